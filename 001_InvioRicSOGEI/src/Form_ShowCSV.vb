@@ -1,0 +1,52 @@
+Imports System.Windows.Forms
+
+Public Class Form_ShowCSV
+    Public pubNomeFileCSV As String
+
+    Private Sub BtnExit_Click(sender As System.Object, e As System.EventArgs) Handles BtnExit.Click
+        Me.Close()
+    End Sub
+
+    Private Sub Form_ShowCSV_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        ' The CSV is deleted whenever this window closes, including after it was opened in another
+        ' program, so pubNomeFileCSV must point to a throwaway copy.
+        Kill(pubNomeFileCSV)
+    End Sub
+
+    Private Sub Form_ShowCSV_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Me.Text = "FILE CSV ERRORI: " & pubNomeFileCSV
+
+        With DGWResult
+            ' The grid has a fixed 30 columns. Each line is split on ';' with no quote handling,
+            ' giving one cell per field.
+            .ColumnCount = 30
+            .RowCount = 1
+            .RowHeadersVisible = False
+
+            .Columns(0).Width = 80
+            .Columns(1).Width = 600
+
+            .ColumnHeadersVisible = False
+            For c = 0 To (.Columns.Count - 1)
+                .Columns(c).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
+            Next
+
+            For Each line As String In System.IO.File.ReadAllLines(pubNomeFileCSV)
+                .Rows.Add(line.Split(";"c))
+            Next
+        End With
+
+    End Sub
+
+    Private Sub BtnCopy_Click(sender As System.Object, e As System.EventArgs) Handles BtnCopy.Click
+        Dim copy_files(0) As String
+        copy_files(0) = pubNomeFileCSV
+
+        Dim do_files As New DataObject(DataFormats.FileDrop, copy_files)
+
+        ' Opens the file with the program Windows associates with its extension.
+        System.Diagnostics.Process.Start(pubNomeFileCSV)
+    End Sub
+
+
+End Class
