@@ -112,11 +112,10 @@ Public Class DataGridViewColumnDateSorter
 
         ' una sola valida
         If Not xOk Then
-            ' An invalid date goes to the end in both directions: after valid ones ascending,
-            ' and again after them descending.
-            Return If(_isAscending, 1, -1)
+            ' An invalid date goes to the end in both directions.
+            Return 1
         ElseIf Not yOk Then
-            Return If(_isAscending, -1, 1)
+            Return -1
         End If
 
         ' entrambe valide: se ascendant => dx vs dy , se descendante => dy vs dx

@@ -158,3 +158,51 @@ Namespace WebServiceDettaglioErrori
         End Sub
     End Class
 End Namespace
+
+Namespace WebServiceDettaglioErrori
+
+    '''<remarks/>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://dettaglioerrori.p730.sanita.sogei.it/")> _
+    Partial Public Class datiOutput
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=0)> _
+        Public Property esitoChiamata As String
+        <System.Xml.Serialization.XmlElementAttribute("esitiNegativi", Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=1)> _
+        Public Property esitiNegativi As dettaglioEsitoNegativo()
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=2)> _
+        Public Property esitiPositivi As esitoPositivo
+    End Class
+
+    '''<remarks/>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://dettaglioerrori.p730.sanita.sogei.it/")> _
+    Partial Public Class esitoPositivo
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, Order:=0)> _
+        Public Property dettagliEsito As dettaglioEsito
+    End Class
+
+    '''<remarks/>
+    <System.Xml.Serialization.XmlTypeAttribute([Namespace]:="http://dettaglioerrori.p730.sanita.sogei.it/")> _
+    Partial Public Class dettaglioEsito
+        <System.Xml.Serialization.XmlElementAttribute(Form:=System.Xml.Schema.XmlSchemaForm.Unqualified, DataType:="base64Binary", Order:=0)> _
+        Public Property csv As Byte()
+    End Class
+
+    <System.ServiceModel.ServiceContractAttribute([Namespace]:="http://dettaglioerrori.p730.sanita.sogei.it/", ConfigurationName:="WebServiceDettaglioErrori.DettaglioErrori730")> _
+    Public Interface DettaglioErrori730
+        <System.ServiceModel.OperationContractAttribute(Action:="", ReplyAction:="*"), _
+         System.ServiceModel.XmlSerializerFormatAttribute(SupportFaults:=True)> _
+        Function DettaglioErrori(ByVal datiInputRichiesta As datiInput) As <System.ServiceModel.MessageParameterAttribute(Name:="datiOutput")> datiOutput
+    End Interface
+
+    Partial Public Class DettaglioErrori730Client
+        Inherits System.ServiceModel.ClientBase(Of DettaglioErrori730)
+        Implements DettaglioErrori730
+
+        Public Sub New(ByVal endpointConfigurationName As String, ByVal remoteAddress As String)
+            MyBase.New(endpointConfigurationName, remoteAddress)
+        End Sub
+
+        Public Function DettaglioErrori(ByVal datiInputRichiesta As datiInput) As datiOutput Implements DettaglioErrori730.DettaglioErrori
+            Return MyBase.Channel.DettaglioErrori(datiInputRichiesta)
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,23 @@
+#!/usr/bin/env bash
+# Installs what is missing, builds every part and runs every test.
+set -euo pipefail
+cd "$(dirname "$0")"
+
+mancanti=""
+for pacchetto in mono-devel libgdiplus xvfb xdg-utils; do
+  dpkg -s "$pacchetto" >/dev/null 2>&1 || mancanti="$mancanti $pacchetto"
+done
+if [ -n "$mancanti" ]; then
+  apt-get update -qq
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $mancanti
+fi
+
+if [ -z "${DISPLAY:-}" ]; then
+  pgrep -x Xvfb >/dev/null || (Xvfb :99 -nolisten tcp >/dev/null 2>&1 &)
+  export DISPLAY=:99
+  sleep 1
+fi
+export MONO_IOMAP=all
+
+dotnet build Progetto.sln
+dotnet test Progetto.sln --no-build
