@@ -20,4 +20,5 @@ fi
 export MONO_IOMAP=all
 
 dotnet build Progetto.sln
+bash stubs/setup.sh
 dotnet test Progetto.sln --no-build

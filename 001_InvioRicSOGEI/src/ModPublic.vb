@@ -229,7 +229,7 @@ Module ModPublic
         Dim CodeBuono As Boolean = False
 
         ' Opens the registry key for the .NET Framework entry.
-        Using NDPRegKey As RegistryKey = RegistryKey.OpenRemoteBaseKey(RegistryHive.LocalMachine, "").OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\")
+        Using NDPRegKey As RegistryKey = RegistryKey.OpenBaseKey(RegistryHive.LocalMachine, RegistryView.Default).OpenSubKey("SOFTWARE\Microsoft\NET Framework Setup\NDP\")
 
             ' http://msdn.microsoft.com/en-us/library/hh925568(v=vs.110).aspx
 

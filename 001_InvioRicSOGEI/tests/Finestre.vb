@@ -1,0 +1,47 @@
+Imports System.Collections.ObjectModel
+Imports System.Reflection
+Imports InvioRicSOGEI
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Drives the program's windows as a user would: starts Form_Main with command-line arguments and
+''' closes the dialogs and message boxes that an action opens, handing each to the test first.
+''' </summary>
+Friend Module Finestre
+    Public Function AvviaMain(ParamArray argomenti As String()) As Form_Main
+        GetType(Microsoft.VisualBasic.ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).
+            SetValue(Global.InvioRicSOGEI.My.MyProject.Application, New ReadOnlyCollection(Of String)(argomenti))
+        Dim finestra As New Form_Main()
+        Esegui(AddressOf finestra.Show)
+        Return finestra
+    End Function
+
+    ''' <summary>Runs azione and returns the texts of the message boxes it showed.</summary>
+    Public Function Esegui(azione As Action, Optional gestisci As Action(Of Form) = Nothing) As List(Of String)
+        Dim messaggi As New List(Of String)
+        Dim aperte = Application.OpenForms.Cast(Of Form)().ToList()
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each finestra In Application.OpenForms.Cast(Of Form)().Except(aperte).Where(Function(f) f.Visible).ToList()
+                        Dim testo = finestra.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                        If testo IsNot Nothing Then
+                            messaggi.Add(CStr(testo.GetValue(finestra)))
+                        ElseIf gestisci IsNot Nothing Then
+                            gestisci(finestra)
+                        End If
+                        finestra.Close()
+                    Next
+                End Sub
+            timer.Start()
+            azione()
+        End Using
+        Return messaggi
+    End Function
+
+    Public Function Messaggio(azione As Action) As String
+        Return String.Join(vbLf, Esegui(azione))
+    End Function
+End Module
