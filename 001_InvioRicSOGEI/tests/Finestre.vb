@@ -22,17 +22,28 @@ Friend Module Finestre
     Public Function Esegui(azione As Action, Optional gestisci As Action(Of Form) = Nothing) As List(Of String)
         Dim messaggi As New List(Of String)
         Dim aperte = Application.OpenForms.Cast(Of Form)().ToList()
+        Dim gestite As New HashSet(Of Form)
+        Dim finite As New HashSet(Of Form)
         Using timer As New Timer With {.Interval = 100}
+            ' Close is asked again on every tick: a window that is still being shown may ignore it.
             AddHandler timer.Tick,
                 Sub()
                     For Each finestra In Application.OpenForms.Cast(Of Form)().Except(aperte).Where(Function(f) f.Visible).ToList()
                         Dim testo = finestra.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                         If testo IsNot Nothing Then
-                            messaggi.Add(CStr(testo.GetValue(finestra)))
-                        ElseIf gestisci IsNot Nothing Then
-                            gestisci(finestra)
+                            If gestite.Add(finestra) Then messaggi.Add(CStr(testo.GetValue(finestra)))
+                            finestra.Close()
+                        ElseIf finite.Contains(finestra) Then
+                            finestra.Close()
+                        ElseIf gestite.Add(finestra) Then
+                            ' Handled after this tick, so that the timer goes on closing the
+                            ' message boxes that the handling opens.
+                            finestra.BeginInvoke(Sub()
+                                                     If gestisci IsNot Nothing Then gestisci(finestra)
+                                                     finite.Add(finestra)
+                                                     finestra.Close()
+                                                 End Sub)
                         End If
-                        finestra.Close()
                     Next
                 End Sub
             timer.Start()

@@ -86,8 +86,8 @@ Module Program
 
     ' The plain PIN when opzionale1 carries an intermediary's site, otherwise the PIN encrypted with
     ' the certificate's public key.
-    Private Function PinValido(login As String, dati As XElement) As Boolean
-        Dim pin = Campo(dati, "pinCode")
+    Private Function PinValido(login As String, dati As XElement, Optional nomePin As String = "pinCode") As Boolean
+        Dim pin = Campo(dati, nomePin)
         If Campo(dati, "opzionale1") = "" Then
             Try
                 pin = Encoding.UTF8.GetString(chiavePin.Decrypt(Convert.FromBase64String(pin), RSAEncryptionPadding.Pkcs1))
@@ -108,7 +108,7 @@ Module Program
                         ricevuta.Add(New XElement("codiceEsito", codice), New XElement("descrizioneEsito", descrizione))
                     End Sub
         Dim risposta As New XElement(operazione.Name.Namespace + "return")
-        If Not PinValido(login, operazione) Then
+        If Not PinValido(login, operazione, "pincodeInvianteCifrato") Then
             esito(risposta, "2", "PINCODE NON VALIDO")
             Return risposta
         End If
@@ -218,12 +218,14 @@ Module Program
         Return risposta
     End Function
 
-    ' Reads the SOAP envelope from a plain text/xml body or from the root part of an MTOM
+    ' Reads the SOAP envelope from a plain text/xml body or from the first part of an MTOM
     ' multipart/related body, putting each xop:Include back as the base64 of the part it names.
     Private Function LeggiBusta(tipo As String, corpo As Byte()) As XDocument
         If Not tipo.StartsWith("multipart/related", StringComparison.OrdinalIgnoreCase) Then Return XDocument.Load(New MemoryStream(corpo))
-        Dim confine = tipo.Split(";"c).Select(Function(p) p.Trim()).First(Function(p) p.StartsWith("boundary=", StringComparison.OrdinalIgnoreCase)).Substring(9).Trim(""""c)
+        ' Mono's client puts the MIME headers, with the boundary, at the start of the body: the first
+        ' line that starts with "--" names the boundary either way.
         Dim testo = Encoding.Latin1.GetString(corpo)
+        Dim confine = testo.Split(vbCrLf).First(Function(r) r.StartsWith("--")).Substring(2)
         Dim parti As New Dictionary(Of String, Byte())
         Dim radice As Byte() = Nothing
         For Each parte In testo.Split("--" & confine).Skip(1)
@@ -252,6 +254,11 @@ Module Program
                     "Content-ID: <root@sistemats>" & vbCrLf & vbCrLf &
                     busta.ToString(SaveOptions.DisableFormatting) & vbCrLf &
                     "--" & confine & "--" & vbCrLf
-        Await risposta.Body.WriteAsync(Encoding.UTF8.GetBytes(testo))
+        Dim corpo = Encoding.UTF8.GetBytes(testo)
+        ' Mono's streamed MTOM reader may read on past the closing boundary: the connection is closed
+        ' after each reply, so that it meets the end of the stream.
+        risposta.Headers.Connection = "close"
+        risposta.ContentLength = corpo.Length
+        Await risposta.Body.WriteAsync(corpo)
     End Function
 End Module
