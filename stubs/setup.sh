@@ -13,7 +13,8 @@ csharp -e 'var k = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(@"SOFTWARE
 
 if [ ! -f "$certificati/server.crt" ]; then
   cd "$certificati"
-  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=SistemaTS stand-in CA" -keyout ca.key -out ca.crt 2>/dev/null
+  # A name of its own for each CA made, so that one made by an earlier checkout and still trusted is not taken for it.
+  openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=SistemaTS stand-in CA $(date +%s%N)" -keyout ca.key -out ca.crt 2>/dev/null
   openssl req -newkey rsa:2048 -nodes -subj "/CN=invioSS730p.sanita.finanze.it" -keyout server.key -out server.csr 2>/dev/null
   printf 'subjectAltName=DNS:invioSS730p.sanita.finanze.it,DNS:invioSS730pTest.sanita.finanze.it\n' > server.ext
   openssl x509 -req -in server.csr -CA ca.crt -CAkey ca.key -CAcreateserial -days 3650 -extfile server.ext -out server.crt 2>/dev/null
