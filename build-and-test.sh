@@ -21,4 +21,9 @@ export MONO_IOMAP=all
 
 dotnet build Progetto.sln
 bash stubs/setup.sh
-dotnet test Progetto.sln --no-build
+# One test project at a time: they share the display and the stand-in server.
+esito=0
+for progetto in */tests/*.Tests.vbproj; do
+  dotnet test "$progetto" --no-build || esito=1
+done
+exit $esito

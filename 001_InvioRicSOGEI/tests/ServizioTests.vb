@@ -88,8 +88,7 @@ Public Class ServizioTests
         Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
 
         Dim csv As List(Of String) = Nothing
-        esito.txtProtocolloSel.Text = protocollo
-        Assert.Empty(Esegui(AddressOf esito.BtnDettErrori.PerformClick, Sub(f) csv = Righe(CType(f, Form_ShowCSV).DGWResult)))
+        Assert.Empty(Esegui(Sub() esito.RichiedeDettaglioErrori(protocollo), Sub(f) csv = Righe(CType(f, Form_ShowCSV).DGWResult)))
         Assert.Equal("FILE;ERRORE", csv(0).Substring(0, 11))
         Assert.Single(csv.Skip(1))
         Assert.StartsWith("spesa3.xml;", csv(1))
