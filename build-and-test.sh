@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 
 mancanti=""
-for pacchetto in mono-devel libgdiplus xvfb xdg-utils; do
+for pacchetto in mono-devel libgdiplus xvfb openbox xdg-utils; do
   dpkg -s "$pacchetto" >/dev/null 2>&1 || mancanti="$mancanti $pacchetto"
 done
 if [ -n "$mancanti" ]; then
@@ -12,9 +12,12 @@ if [ -n "$mancanti" ]; then
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $mancanti
 fi
 
+# A display with a window manager, as on a desktop: it gives the focus back to the window under a closed dialog.
 if [ -z "${DISPLAY:-}" ]; then
   pgrep -x Xvfb >/dev/null || (Xvfb :99 -nolisten tcp >/dev/null 2>&1 &)
   export DISPLAY=:99
+  sleep 1
+  pgrep -x openbox >/dev/null || (openbox >/dev/null 2>&1 &)
   sleep 1
 fi
 export MONO_IOMAP=all

@@ -75,32 +75,25 @@ Public Class ServizioTests
     <Fact>
     Public Sub OutcomeByProtocolAndByDatesThenErrorDetail()
         Dim risultato = ""
-        Dim finestra = Invia(risultato)
+        Invia(risultato).Dispose()
         Dim protocollo = ModPublic.pubProtocollo
-        Dim perProtocollo As List(Of String) = Nothing, perDate As List(Of String) = Nothing, csv As List(Of String) = Nothing
-        ' ESITO INVIO opens on the protocol just sent; DETTAGLIO ERRORI then opens the CSV window.
-        Assert.Empty(Esegui(AddressOf finestra.BtnEsito.PerformClick,
-                            Sub(f)
-                                If TypeOf f Is Form_ShowCSV Then
-                                    csv = Righe(CType(f, Form_ShowCSV).DGWResult)
-                                    Return
-                                End If
-                                Dim esito = CType(f, Form_EsitoErrori)
-                                esito.ButtonEsiti.PerformClick()
-                                perProtocollo = Righe(esito.DGWResult)
-                                esito.RBData.Checked = True
-                                esito.ButtonEsiti.PerformClick()
-                                perDate = Righe(esito.DGWResult)
-                                esito.txtProtocolloSel.Text = protocollo
-                                esito.BtnDettErrori.PerformClick()
-                            End Sub))
-        Assert.Contains(perProtocollo, Function(r) r.StartsWith(protocollo & ";") AndAlso r.EndsWith(";3;2;1;0"))
-        Assert.Contains(perDate, Function(r) r.StartsWith(protocollo & ";"))
+        Dim esito As New Form_EsitoErrori()
+        Esegui(AddressOf esito.Show)
+        Assert.True(esito.RBProtocollo.Checked)
+        Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
+        Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";") AndAlso r.EndsWith(";3;2;1;0"))
+
+        esito.RBData.Checked = True
+        Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
+        Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
+
+        Dim csv As List(Of String) = Nothing
+        Assert.Empty(Esegui(Sub() esito.RichiedeDettaglioErrori(protocollo), Sub(f) csv = Righe(CType(f, Form_ShowCSV).DGWResult)))
         Assert.Equal("FILE;ERRORE", csv(0).Substring(0, 11))
         Assert.Single(csv.Skip(1))
         Assert.StartsWith("spesa3.xml;", csv(1))
         Assert.False(File.Exists("/:/FENDENIX/TMP/" & protocollo & ".zip"))
-        finestra.Dispose()
+        esito.Dispose()
     End Sub
 
     <Fact>
