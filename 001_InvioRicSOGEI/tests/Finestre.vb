@@ -47,6 +47,17 @@ Friend Module Finestre
                     Next
                 End Sub
             timer.Start()
+            ' The window acted on is made the active one, as a user's click makes it: a dialog that it
+            ' opens takes it as its owner.
+            Dim sopra = aperte.LastOrDefault(Function(f) f.Visible)
+            If sopra IsNot Nothing Then
+                sopra.Activate()
+                Dim limite = Date.Now.AddSeconds(3)
+                While Form.ActiveForm IsNot sopra AndAlso Date.Now < limite
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(20)
+                End While
+            End If
             azione()
         End Using
         Return messaggi

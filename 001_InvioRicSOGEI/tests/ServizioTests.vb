@@ -87,8 +87,11 @@ Public Class ServizioTests
         Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
         Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
 
+        ' The CSV window is read once it has loaded the file, before it goes and deletes it.
         Dim csv As List(Of String) = Nothing
-        Assert.Empty(Esegui(Sub() esito.RichiedeDettaglioErrori(protocollo), Sub(f) csv = Righe(CType(f, Form_ShowCSV).DGWResult)))
+        Dim finestraCsv = Global.InvioRicSOGEI.My.MyProject.Forms.Form_ShowCSV
+        AddHandler finestraCsv.Load, Sub() csv = Righe(finestraCsv.DGWResult)
+        Assert.Empty(Esegui(Sub() esito.RichiedeDettaglioErrori(protocollo)))
         Assert.Equal("FILE;ERRORE", csv(0).Substring(0, 11))
         Assert.Single(csv.Skip(1))
         Assert.StartsWith("spesa3.xml;", csv(1))
