@@ -83,9 +83,12 @@ Public Class ServizioTests
         Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
         Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";") AndAlso r.EndsWith(";3;2;1;0"))
 
-        esito.RBData.Checked = True
-        Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
-        Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
+        Dim perDate As New Form_EsitoErrori()
+        Esegui(AddressOf perDate.Show)
+        perDate.RBData.Checked = True
+        Assert.Empty(Esegui(AddressOf perDate.ButtonEsiti.PerformClick))
+        Assert.Contains(Righe(perDate.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
+        perDate.Dispose()
 
         ' The CSV window is read once it has loaded the file, before it goes and deletes it.
         Dim csv As List(Of String) = Nothing
