@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 
 mancanti=""
-for pacchetto in mono-devel libgdiplus xvfb openbox xdg-utils; do
+for pacchetto in mono-devel libgdiplus xvfb openbox xdotool xdg-utils; do
   dpkg -s "$pacchetto" >/dev/null 2>&1 || mancanti="$mancanti $pacchetto"
 done
 if [ -n "$mancanti" ]; then

@@ -63,6 +63,15 @@ Friend Module Finestre
         Return messaggi
     End Function
 
+    ''' <summary>Runs xdotool on the display, for a program started in a process of its own.</summary>
+    Public Function Xdotool(argomenti As String) As String
+        Using processo = Process.Start(New ProcessStartInfo("timeout", "30 xdotool " & argomenti) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim uscita = processo.StandardOutput.ReadToEnd()
+            processo.WaitForExit()
+            Return uscita.Trim()
+        End Using
+    End Function
+
     Public Function Messaggio(azione As Action) As String
         Return String.Join(vbLf, Esegui(azione))
     End Function

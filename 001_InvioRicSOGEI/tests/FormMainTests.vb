@@ -73,4 +73,23 @@ Public Class FormMainTests
         Assert.Equal("9876543210", DecriptaPin(seconda.lblPINCriptato.Text))
         seconda.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub ChiudiEndsTheProgram()
+        Dim avvio As New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "InvioRicSOGEI.exe") & """ C PRVMRA80A01H501U /tmp/invio.zip") With {.UseShellExecute = False}
+        Using programma = Process.Start(avvio)
+            Try
+                Dim finestra = Xdotool("search --sync --name ""SISTEMA TS - INVIO ASINCRONO""").Split(ChrW(10))(0)
+                Dim misure = Xdotool("getwindowgeometry --shell " & finestra)
+                Dim larghezza = CInt(Text.RegularExpressions.Regex.Match(misure, "WIDTH=(\d+)").Groups(1).Value)
+                Dim altezza = CInt(Text.RegularExpressions.Regex.Match(misure, "HEIGHT=(\d+)").Groups(1).Value)
+                ' The centre of CHIUDI, at 630,282 of the 728 x 481 window as designed.
+                Xdotool("mousemove --window " & finestra & " " & (larghezza * 630 \ 728) & " " & (altezza * 282 \ 481) & " click 1")
+                Assert.True(programma.WaitForExit(30000))
+                Assert.Equal(0, programma.ExitCode)
+            Finally
+                If Not programma.HasExited Then programma.Kill()
+            End Try
+        End Using
+    End Sub
 End Class

@@ -146,4 +146,27 @@ Public Class PdfToXlsConverterTests
         Assert.Equal({"05/01/2024", "05/01/2024", "", "300", "VERSAMENTO"}, righe(2))
         Assert.Equal(3, righe.Count)
     End Sub
+
+    <Fact>
+    Public Sub MainEndsQuietlyWhenTheDialogIsCancelled()
+        Dim avvio As New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "PdfToXlsVB.exe") & """ ESTRATTO_DARENEGATIVO BCC") With {.UseShellExecute = False}
+        Using programma = Process.Start(avvio)
+            Try
+                Dim dialogo = Xdotool("search --sync --name ""Seleziona il file PDF da convertire""").Split(ChrW(10))(0)
+                Xdotool("windowactivate --sync " & dialogo & " key Escape")
+                Assert.True(programma.WaitForExit(30000))
+                Assert.Equal(0, programma.ExitCode)
+            Finally
+                If Not programma.HasExited Then programma.Kill()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared Function Xdotool(argomenti As String) As String
+        Using processo = Process.Start(New ProcessStartInfo("timeout", "30 xdotool " & argomenti) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim uscita = processo.StandardOutput.ReadToEnd()
+            processo.WaitForExit()
+            Return uscita.Trim()
+        End Using
+    End Function
 End Class
