@@ -84,8 +84,13 @@ Public Class FormMainTests
                 Dim larghezza = CInt(Text.RegularExpressions.Regex.Match(misure, "WIDTH=(\d+)").Groups(1).Value)
                 Dim altezza = CInt(Text.RegularExpressions.Regex.Match(misure, "HEIGHT=(\d+)").Groups(1).Value)
                 ' The centre of CHIUDI, at 630,282 of the 728 x 481 window as designed.
-                Xdotool("mousemove --window " & finestra & " " & (larghezza * 630 \ 728) & " " & (altezza * 282 \ 481) & " click 1")
-                Assert.True(programma.WaitForExit(30000))
+                ' Clicked again until the window, once ready, takes the click.
+                Dim tentativi = 0
+                While Not programma.WaitForExit(1000) AndAlso tentativi < 30
+                    Xdotool("mousemove --window " & finestra & " " & (larghezza * 630 \ 728) & " " & (altezza * 282 \ 481) & " click 1")
+                    tentativi += 1
+                End While
+                Assert.True(programma.HasExited)
                 Assert.Equal(0, programma.ExitCode)
             Finally
                 If Not programma.HasExited Then programma.Kill()

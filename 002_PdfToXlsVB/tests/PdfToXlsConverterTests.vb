@@ -153,8 +153,13 @@ Public Class PdfToXlsConverterTests
         Using programma = Process.Start(avvio)
             Try
                 Dim dialogo = Xdotool("search --sync --name ""Seleziona il file PDF da convertire""").Split(ChrW(10))(0)
-                Xdotool("windowactivate --sync " & dialogo & " key Escape")
-                Assert.True(programma.WaitForExit(30000))
+                ' Escape again until the dialog, once ready for keys, takes it.
+                Dim tentativi = 0
+                While Not programma.WaitForExit(1000) AndAlso tentativi < 30
+                    Xdotool("windowactivate --sync " & dialogo & " key Escape")
+                    tentativi += 1
+                End While
+                Assert.True(programma.HasExited)
                 Assert.Equal(0, programma.ExitCode)
             Finally
                 If Not programma.HasExited Then programma.Kill()
