@@ -14,9 +14,12 @@ fi
 
 # A display with a window manager, as on a desktop: it gives the focus back to the window under a closed dialog.
 if [ -z "${DISPLAY:-}" ]; then
-  pgrep -x Xvfb >/dev/null || (Xvfb :99 -nolisten tcp >/dev/null 2>&1 &)
   export DISPLAY=:99
-  sleep 1
+  pgrep -x Xvfb >/dev/null || (Xvfb :99 -nolisten tcp >/dev/null 2>&1 &)
+  for _ in $(seq 1 50); do
+    xdotool getdisplaygeometry >/dev/null 2>&1 && break
+    sleep 0.2
+  done
   pgrep -x openbox >/dev/null || (openbox >/dev/null 2>&1 &)
   sleep 1
 fi
