@@ -96,8 +96,8 @@ Public Class Form_EsitoErrori
             ' successful call.
             If Val(OUTDati.esitoChiamata) = 0 Then
                 With DGWResult
-                    .RowCount = 1
                     .ColumnCount = 7
+                    .RowCount = 1
 
                     .RowHeadersVisible = False
 
@@ -135,8 +135,8 @@ Public Class Form_EsitoErrori
             Else
 
                 With DGWResult
-                    .RowCount = 1
                     .ColumnCount = 2
+                    .RowCount = 1
 
                     .RowHeadersVisible = False
 
@@ -349,10 +349,10 @@ Public Class Form_EsitoErrori
     End Sub
 
     Private Sub btnOpenPDF_Click(sender As Object, e As EventArgs) Handles btnOpenPDF.Click
-        ' Hiding instead of closing ends ShowDialog but keeps the instance, so the caller can
-        ' still read pubRisposta.
+        ' Ending the dialog instead of closing it keeps the instance, so the caller can still read
+        ' pubRisposta.
         pubRisposta = "RICEVUTA"
-        Me.Visible = False
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub ButtonEsiti_ClickButtonArea(Sender As Object, e As MouseEventArgs) Handles ButtonEsiti.ClickButtonArea

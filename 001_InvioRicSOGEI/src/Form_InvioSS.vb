@@ -224,14 +224,14 @@ Public Class Form_InvioSS
 
     Private Sub btnRicevuta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRicevuta.Click
         pubRisposta = "RICEVUTA"
-        ' Hiding rather than closing keeps this instance, and pubRisposta, available to the code
-        ' that opened the form.
-        Me.Visible = False
+        ' Ending the dialog rather than closing it keeps this instance, and pubRisposta, available to
+        ' the code that opened the form.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub BtnEsito_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEsito.Click
         pubRisposta = "ESITO"
-        Me.Visible = False
+        Me.DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub BtnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnExit.Click

@@ -41,7 +41,8 @@ Friend Module Finestre
                             finestra.BeginInvoke(Sub()
                                                      If gestisci IsNot Nothing Then gestisci(finestra)
                                                      finite.Add(finestra)
-                                                     finestra.Close()
+                                                     ' One that the handling ended is left as the program leaves it.
+                                                     If finestra.Visible Then finestra.Close()
                                                  End Sub)
                         End If
                     Next

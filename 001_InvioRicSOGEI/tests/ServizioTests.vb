@@ -36,7 +36,9 @@ Public Class ServizioTests
         Return finestra
     End Function
 
+    ' Paints the grid, as its window shows it, then reads its rows.
     Private Shared Function Righe(griglia As DataGridView) As List(Of String)
+        griglia.DrawToBitmap(New Drawing.Bitmap(griglia.Width, griglia.Height), griglia.ClientRectangle)
         Return griglia.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow AndAlso r.Cells(0).Value IsNot Nothing).
             Select(Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))).ToList()
     End Function
@@ -53,6 +55,24 @@ Public Class ServizioTests
         Dim log = File.ReadAllText("/:/SMART.EUR/AZ09/___TS25.log")
         Assert.Contains("*** INVIO DI PROVA 'TEST MODE' ***", log)
         Assert.Contains("PROTOCOLLO:       " & ModPublic.pubProtocollo, log)
+    End Sub
+
+    <Fact>
+    Public Sub SendWindowOutcomeOpensTheOutcomeWindowAndFreesTheMainOne()
+        Dim finestra = AvviaMain("C", "PRVMRA80A01H501U", CreaZip())
+        finestra.chkTestMode.Checked = True
+        Dim aperte As New List(Of String)
+        Esegui(AddressOf finestra.btnInvioSS.PerformClick,
+               Sub(f)
+                   aperte.Add(f.Name)
+                   If TypeOf f Is Form_InvioSS Then
+                       CType(f, Form_InvioSS).btnINVIO.PerformClick()
+                       CType(f, Form_InvioSS).BtnEsito.PerformClick()
+                   End If
+               End Sub)
+        Assert.Equal({"Form_InvioSS", "Form_EsitoErrori"}, aperte)
+        Assert.True(finestra.Enabled)
+        finestra.Dispose()
     End Sub
 
     <Fact>
