@@ -54,7 +54,12 @@ Public Class Form_RicevutePDF
 
             If Val(OUTDati.esitoChiamata) = 0 Then
                 System.IO.File.WriteAllBytes(LOCFILEPDFName, OUTDati.pdf)
-                System.Diagnostics.Process.Start(New ProcessStartInfo With {.FileName = LOCFILEPDFName, .UseShellExecute = True})
+                ' On Unix xdg-open gets it: Mono's shell-execute does not hand a document on to it.
+                If Environment.OSVersion.Platform = PlatformID.Unix Then
+                    System.Diagnostics.Process.Start("xdg-open", """" & LOCFILEPDFName.Replace("\", "/") & """")
+                Else
+                    System.Diagnostics.Process.Start(New ProcessStartInfo With {.FileName = LOCFILEPDFName, .UseShellExecute = True})
+                End If
             Else
                 MessageBox.Show("RICEVUTA NON DISPONIBILE: " & OUTDati.esitoChiamata & " - " & OUTDati.descrizioneEsito, "AVVISO")
             End If

@@ -44,8 +44,13 @@ Public Class Form_ShowCSV
 
         Dim do_files As New DataObject(DataFormats.FileDrop, copy_files)
 
-        ' Opens the file with the program Windows associates with its extension.
-        System.Diagnostics.Process.Start(pubNomeFileCSV)
+        ' Opens the file with the program the desktop associates with its extension; on Unix
+        ' through xdg-open, since Mono's shell-execute does not hand a document on to it.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & pubNomeFileCSV.Replace("\", "/") & """")
+        Else
+            System.Diagnostics.Process.Start(pubNomeFileCSV)
+        End If
     End Sub
 
 

@@ -154,8 +154,8 @@ Public Class ServizioTests
         Dim protocollo = ModPublic.pubProtocollo
         Dim pdf = "/:/FENDENIX/TMP/" & protocollo & ".pdf"
         File.Delete(pdf)
-        ' Opening the saved PDF with the default program is up to the desktop; only the file is checked.
-        Esegui(AddressOf finestra.btnRicevute.PerformClick, Sub(f) CType(f, Form_RicevutePDF).ButtonRicevuta.PerformClick())
+        ' Once saved, the PDF goes to the desktop's default program with no message shown.
+        Assert.Empty(Esegui(AddressOf finestra.btnRicevute.PerformClick, Sub(f) CType(f, Form_RicevutePDF).ButtonRicevuta.PerformClick()))
         Using documento = PdfDocument.Open(pdf)
             Dim testo = String.Join(" ", documento.GetPage(1).GetWords().Select(Function(w) w.Text))
             Assert.Contains("PROTOCOLLO: " & protocollo, testo)

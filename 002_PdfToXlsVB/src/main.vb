@@ -79,10 +79,15 @@ Module Program
                     risultato = PdfToXlsConverter.ConvertiSmartCBI(pdfPath, xlsPath, fileXls, DarePositivoaNegativo)
             End Select
             ' --- Apri il file XLS nell'applicazione grafica predefinita ---
-            System.Diagnostics.Process.Start(New ProcessStartInfo With {
+            ' On Unix xdg-open gets it: Mono's shell-execute does not hand a document on to it.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", """" & risultato.FileXls.Replace("\", "/") & """")
+            Else
+                System.Diagnostics.Process.Start(New ProcessStartInfo With {
                     .FileName = risultato.FileXls,
                     .UseShellExecute = True
                 })
+            End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
