@@ -345,6 +345,8 @@ Public Class Form_EsitoErrori
     End Sub
 
     Private Sub DGWResult_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGWResult.CellContentClick
+        ' A click on a column header's text comes with row index -1.
+        If e.RowIndex < 0 Then Exit Sub
         txtProtocolloSel.Text = DGWResult.Rows(e.RowIndex).Cells(0).Value
     End Sub
 

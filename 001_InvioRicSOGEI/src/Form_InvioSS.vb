@@ -147,6 +147,7 @@ Public Class Form_InvioSS
 
 
             item = client.inviaFileMtom(param1, pinCode, proprietario, param2, Nothing, Nothing, buffer)
+            client.Close()
             ' This resets the process-wide callback so that later HTTPS calls elsewhere in the
             ' application are not validated by this form's handler.
             ServicePointManager.ServerCertificateValidationCallback = Nothing
@@ -181,7 +182,7 @@ Public Class Form_InvioSS
             End If
 
             RTBResult.Clear()
-            RTBResult.AppendText("Invio eseguito --> " & Date.Now.ToString("dd/MM/yyyy HH: mm:ss") & vbCrLf)
+            RTBResult.AppendText("Invio eseguito --> " & Date.Now.ToString("dd/MM/yyyy HH:mm:ss") & vbCrLf)
             RTBResult.AppendText("Codice Esito: " & item.codiceEsito & vbCrLf)
             RTBResult.AppendText(item.descrizioneEsito & vbCrLf)
 

@@ -8,9 +8,12 @@ Public Class Form_ShowCSV
     End Sub
 
     Private Sub Form_ShowCSV_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        ' The CSV is deleted whenever this window closes, including after it was opened in another
-        ' program, so pubNomeFileCSV must point to a throwaway copy.
-        Kill(pubNomeFileCSV)
+        ' The CSV is deleted whenever this window closes, so pubNomeFileCSV must point to a throwaway
+        ' copy. One still open in another program, or already gone, is left as it is.
+        Try
+            Kill(pubNomeFileCSV)
+        Catch ex As System.IO.IOException
+        End Try
     End Sub
 
     Private Sub Form_ShowCSV_Load(sender As Object, e As EventArgs) Handles MyBase.Load

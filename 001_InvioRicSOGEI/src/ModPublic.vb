@@ -288,9 +288,11 @@ Module ModPublic
 
                             End If
 
+                            Cod2_RegKey.Close()
                         Next
                     End If
 
+                    RegKey.Close()
                 End If
 
             Next

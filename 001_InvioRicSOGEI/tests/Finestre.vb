@@ -24,6 +24,9 @@ Friend Module Finestre
         Dim aperte = Application.OpenForms.Cast(Of Form)().ToList()
         Dim gestite As New HashSet(Of Form)
         Dim finite As New HashSet(Of Form)
+        ' An exception that a window's event leaves unhandled counts as a message shown.
+        Dim eccezione As Threading.ThreadExceptionEventHandler = Sub(s, e) messaggi.Add(e.Exception.Message)
+        AddHandler Application.ThreadException, eccezione
         Using timer As New Timer With {.Interval = 100}
             ' Close is asked again on every tick: a window that is still being shown may ignore it.
             AddHandler timer.Tick,
@@ -61,6 +64,7 @@ Friend Module Finestre
             End If
             azione()
         End Using
+        RemoveHandler Application.ThreadException, eccezione
         Return messaggi
     End Function
 

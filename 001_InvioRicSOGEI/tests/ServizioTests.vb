@@ -102,6 +102,11 @@ Public Class ServizioTests
         Assert.True(esito.RBProtocollo.Checked)
         Assert.Empty(Esegui(AddressOf esito.ButtonEsiti.PerformClick))
         Assert.Contains(Righe(esito.DGWResult), Function(r) r.StartsWith(protocollo & ";") AndAlso r.EndsWith(";3;2;1;0"))
+        ' A click on a header's text (row -1, as .NET reports it; Mono's grid raises none), then on the row.
+        Dim clic = GetType(Form_EsitoErrori).GetMethod("DGWResult_CellContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        clic.Invoke(esito, {esito.DGWResult, New DataGridViewCellEventArgs(0, -1)})
+        clic.Invoke(esito, {esito.DGWResult, New DataGridViewCellEventArgs(0, 0)})
+        Assert.Equal(protocollo, esito.txtProtocolloSel.Text)
 
         Dim perDate As New Form_EsitoErrori()
         Esegui(AddressOf perDate.Show)
@@ -110,10 +115,14 @@ Public Class ServizioTests
         Assert.Contains(Righe(perDate.DGWResult), Function(r) r.StartsWith(protocollo & ";"))
         perDate.Dispose()
 
-        ' The CSV window is read once it has loaded the file, before it goes and deletes it.
+        ' The CSV window is read once it has loaded the file; the file is then removed, as another
+        ' program may do, before the window goes to delete it.
         Dim csv As List(Of String) = Nothing
         Dim finestraCsv = Global.InvioRicSOGEI.My.MyProject.Forms.Form_ShowCSV
-        AddHandler finestraCsv.Load, Sub() csv = Righe(finestraCsv.DGWResult)
+        AddHandler finestraCsv.Load, Sub()
+                                         csv = Righe(finestraCsv.DGWResult)
+                                         File.Delete(finestraCsv.pubNomeFileCSV)
+                                     End Sub
         Assert.Empty(Esegui(Sub() esito.RichiedeDettaglioErrori(protocollo)))
         Assert.Equal("FILE;ERRORE", csv(0).Substring(0, 11))
         Assert.Single(csv.Skip(1))
