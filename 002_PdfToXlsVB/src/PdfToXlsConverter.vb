@@ -279,7 +279,8 @@ Public NotInheritable Class PdfToXlsConverter
 
             ' When there is no addition yet, the single following line is examined if it is not a
             ' data line. Prefixed text is kept as pending for the next movement. Any other text is
-            ' appended to this movement, or becomes its main text if it has none.
+            ' appended to this movement, or becomes its main text if it has none. Either way the
+            ' line is taken here, so the next pass skips it.
             If String.IsNullOrWhiteSpace(descrizioneAggiuntiva) AndAlso indice + 1 < righe.Count Then
                 Dim paroleSuccessive = OrdinaParole(righe(indice + 1).Parole)
                 If paroleSuccessive IsNot Nothing AndAlso paroleSuccessive.Count > 0 AndAlso Not RigaDatiValida(paroleSuccessive) Then
@@ -293,6 +294,7 @@ Public NotInheritable Class PdfToXlsConverter
                         Else
                             descrizionePrincipale = testoSuccessivo.Trim()
                         End If
+                        indice += 1
                     End If
                 End If
             End If

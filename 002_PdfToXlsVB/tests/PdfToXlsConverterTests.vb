@@ -61,6 +61,8 @@ Public Class PdfToXlsConverterTests
             "300=COMMISSIONI BONIFICO",
             "40=05/01/2024|100=05/01/2024|185=1,50|300=SEPA",
             "40=08/01/2024|100=08/01/2024|248=1.250,00|300=STIPENDIO GENNAIO",
+            "300=DITTA ROSSI",
+            "40=09/01/2024|100=09/01/2024|185=2,00",
             "---",
             "40=DATA|100=VALUTA|170=DARE|240=AVERE|300=DESCRIZIONE OPERAZIONI",
             "40=01/02/2024|100=01/02/2024|185=7,25|300=CANONE MENSILE")
@@ -72,9 +74,10 @@ Public Class PdfToXlsConverterTests
         Assert.Equal({"DATA", "VALUTA", "DARE", "AVERE", "DESCRIZIONE OPERAZIONI"}, righe(0))
         Assert.Equal({"02/01/2024", "03/01/2024", "10", "", "PAGAMENTO UTENZE LUCE"}, righe(1))
         Assert.Equal({"05/01/2024", "05/01/2024", "1.5", "", "COMMISSIONI BONIFICO SEPA"}, righe(2))
-        Assert.Equal({"08/01/2024", "08/01/2024", "", "1250", "STIPENDIO GENNAIO"}, righe(3))
-        Assert.Equal({"01/02/2024", "01/02/2024", "7.25", "", "CANONE MENSILE"}, righe(4))
-        Assert.Equal(5, righe.Count)
+        Assert.Equal({"08/01/2024", "08/01/2024", "", "1250", "STIPENDIO GENNAIO DITTA ROSSI"}, righe(3))
+        Assert.Equal({"09/01/2024", "09/01/2024", "2", "", ""}, righe(4))
+        Assert.Equal({"01/02/2024", "01/02/2024", "7.25", "", "CANONE MENSILE"}, righe(5))
+        Assert.Equal(6, righe.Count)
     End Sub
 
     <Fact>
