@@ -38,7 +38,7 @@ Partial Class Form_InvioSS
         Me.BtnEsito = New CButtonLib.CButton()
         Me.btnRicevuta = New CButtonLib.CButton()
         Me.RTBResult = New System.Windows.Forms.RichTextBox()
-        Me.ToolStripMenuItem = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.CutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.CopyToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PasteToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -46,7 +46,7 @@ Partial Class Form_InvioSS
         Me.lblEndPoint = New System.Windows.Forms.Label()
         Me.GroupBox1.SuspendLayout()
         Me.GroupBoxEsito.SuspendLayout()
-        Me.ToolStripMenuItem.SuspendLayout()
+        Me.ContextMenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
         'btnINVIO
@@ -237,7 +237,7 @@ Partial Class Form_InvioSS
         'RTBResult
         '
         Me.RTBResult.AutoWordSelection = True
-        Me.RTBResult.ContextMenuStrip = Me.ToolStripMenuItem
+        Me.RTBResult.ContextMenuStrip = Me.ContextMenuStrip1
         Me.RTBResult.Font = New System.Drawing.Font("Lucida Sans Unicode", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.RTBResult.HideSelection = False
         Me.RTBResult.Location = New System.Drawing.Point(6, 16)
@@ -247,11 +247,11 @@ Partial Class Form_InvioSS
         Me.RTBResult.TabIndex = 0
         Me.RTBResult.Text = ""
         '
-        'ToolStripMenuItem
+        'ContextMenuStrip1
         '
-        Me.ToolStripMenuItem.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CutToolStripMenuItem, Me.CopyToolStripMenuItem, Me.PasteToolStripMenuItem})
-        Me.ToolStripMenuItem.Name = "ContextMenuStrip1"
-        Me.ToolStripMenuItem.Size = New System.Drawing.Size(110, 70)
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CutToolStripMenuItem, Me.CopyToolStripMenuItem, Me.PasteToolStripMenuItem})
+        Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
+        Me.ContextMenuStrip1.Size = New System.Drawing.Size(110, 70)
         '
         'CutToolStripMenuItem
         '
@@ -322,7 +322,7 @@ Partial Class Form_InvioSS
         Me.GroupBox1.ResumeLayout(False)
         Me.GroupBox1.PerformLayout()
         Me.GroupBoxEsito.ResumeLayout(False)
-        Me.ToolStripMenuItem.ResumeLayout(False)
+        Me.ContextMenuStrip1.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
@@ -342,7 +342,7 @@ Partial Class Form_InvioSS
     Friend WithEvents BtnExit As CButtonLib.CButton
     Friend WithEvents btnRicevuta As CButtonLib.CButton
     Friend WithEvents BtnEsito As CButtonLib.CButton
-    Friend WithEvents ToolStripMenuItem As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents CutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CopyToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PasteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -27,7 +27,7 @@ Public Class Form_InvioSS
         lblEndPoint.Text = pubWebServiceURL
     End Sub
 
-    Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem.Click
+    Private Sub CutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CutToolStripMenuItem.Click
         RTBResult.Cut()
     End Sub
 

@@ -93,6 +93,17 @@ Public Class ServizioTests
     End Sub
 
     <Fact>
+    Public Sub ResultMenuCutsTheSelectedText()
+        Dim finestra As New Form_InvioSS()
+        Esegui(AddressOf finestra.Show)
+        finestra.RTBResult.Text = "Invio eseguito"
+        finestra.RTBResult.Select(0, 6)
+        finestra.CutToolStripMenuItem.PerformClick()
+        Assert.Equal("eseguito", finestra.RTBResult.Text)
+        finestra.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub OutcomeByProtocolAndByDatesThenErrorDetail()
         Dim risultato = ""
         Invia(risultato).Dispose()
