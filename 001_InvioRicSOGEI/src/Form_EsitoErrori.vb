@@ -34,14 +34,6 @@ Public Class Form_EsitoErrori
             ' pubProtocollo is overwritten here in both modes, even when searching by date.
             pubProtocollo = txtProtocollo.Text.Trim
 
-            'Create a binding
-            Dim httpbind As New ServiceModel.BasicHttpBinding()
-            httpbind.TransferMode = ServiceModel.TransferMode.Streamed
-            httpbind.MessageEncoding = ServiceModel.WSMessageEncoding.Mtom
-            httpbind.Security.Mode = ServiceModel.BasicHttpSecurityMode.Transport
-            httpbind.SendTimeout = New TimeSpan(0, 5, 0)
-            httpbind.MaxReceivedMessageSize = Int32.MaxValue
-
             ' ServicePointManager settings are process-wide, so TLS 1.2 applies to every later
             ' HTTPS call in the application, not just this one.
             System.Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls12
@@ -54,7 +46,7 @@ Public Class Form_EsitoErrori
             Dim EsitoWS As New WebServiceEsitoInvio.EsitoInvioDatiSpesa730Client("EsitoInvioDatiSpesa730Port", pubWebServiceEsitoURL)
 
             Dim InDati As New WebServiceEsitoInvio.datiInput
-            Dim OUTDati As New WebServiceEsitoInvio.datiOutput
+            Dim OUTDati As WebServiceEsitoInvio.datiOutput
 
             ' Default PIN. In the delegated case it is replaced below, so this assignment must
             ' stay before that block.
@@ -72,18 +64,14 @@ Public Class Form_EsitoErrori
             End If
 
             'IN CASO DI DELEGA --------------------------------------
-            Dim sSede As String = Nothing
             ' For an intermediary, the office goes in opzionale1 and the plain PIN replaces the
             ' encrypted one.
             If pubIntermediario = True Then
-                sSede = pubSedeIntermediario
-                InDati.opzionale1 = sSede
+                InDati.opzionale1 = pubSedeIntermediario
 
                 InDati.pinCode = pubPincode
             End If
             '--------------------------------------------------------
-
-            System.Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf CertificateHandlers
 
             EsitoWS.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior(pubLogin, pubPassword))
 
@@ -205,20 +193,9 @@ Public Class Form_EsitoErrori
         ' INVOCA IL WEB SERVICE
         ' ----------------------------------------------------------------------
         Try
-            ' ----------------------------------------------------------------------
-            'Creo il binding
-            ' ----------------------------------------------------------------------
-            Dim httpbind As New ServiceModel.BasicHttpBinding()
-            httpbind.TransferMode = ServiceModel.TransferMode.Streamed
-            httpbind.MessageEncoding = ServiceModel.WSMessageEncoding.Mtom
-            httpbind.Security.Mode = ServiceModel.BasicHttpSecurityMode.Transport
-            httpbind.SendTimeout = New TimeSpan(0, 5, 0)
-            httpbind.MaxReceivedMessageSize = Int32.MaxValue
-
-
             Dim SICOGE_WS As New WebServiceDettaglioErrori.DettaglioErrori730Client("DettaglioErrori730Port", pubWebServiceDettErroriURL)
             Dim InDati As New WebServiceDettaglioErrori.datiInput
-            Dim OUTDati As New WebServiceDettaglioErrori.datiOutput
+            Dim OUTDati As WebServiceDettaglioErrori.datiOutput
 
             InDati.pinCode = pubPinCodeCriptato
 
@@ -242,10 +219,8 @@ Public Class Form_EsitoErrori
             ' ----------------------------------------------------------------------
             'IN CASO DI DELEGA
             ' ----------------------------------------------------------------------
-            Dim sSede As String = Nothing
             If pubIntermediario = True Then
-                sSede = pubSedeIntermediario
-                InDati.opzionale1 = sSede
+                InDati.opzionale1 = pubSedeIntermediario
 
                 InDati.pinCode = pubPincode
             End If

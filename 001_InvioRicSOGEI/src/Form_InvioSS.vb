@@ -85,16 +85,6 @@ Public Class Form_InvioSS
     Public Sub InviaSS()
         Try
 
-            Dim oBasicHttpBinding As New System.ServiceModel.BasicHttpBinding
-            '--- se si trasferiscono file compressi occorre adottare la trasmissione MTOM
-            oBasicHttpBinding.TransferMode = System.ServiceModel.TransferMode.Streamed
-            oBasicHttpBinding.MessageEncoding = WSMessageEncoding.Mtom
-            '--- parametri specifici per le connssioni SSL/TLS (nei casi di soffiti web service)
-            oBasicHttpBinding.Security.Mode = System.ServiceModel.BasicHttpSecurityMode.Transport
-            oBasicHttpBinding.SendTimeout = New TimeSpan(0, 5, 0) 'se si allegano file (come ad es.in MTOM) si deve impostare un timeout minimo di 5 minuti!
-            ' 2147483647 is Int32.MaxValue, the largest size the binding accepts.
-            oBasicHttpBinding.MaxReceivedMessageSize = 2147483647 'a causa della definizione dell'InvioTelematicoSS730pMtom_InputMessageAction nel Wsdl e nell'Xsd il limite questa dimensione non può essere modificato
-
             ' This is process-wide and allows only TLS 1.2, replacing any other protocols enabled
             ' before, for every later HTTPS call in the application.
             ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12
@@ -131,22 +121,22 @@ Public Class Form_InvioSS
             '--- Passaggio dei parametri per l'invio SS
             Dim pinCode As String = pubPinCodeCriptato
 
-            Dim item As New WebServiceInvioSS.ricevutaInvio
+            Dim item As WebServiceInvioSS.ricevutaInvio
 
-            Dim param1 As String
-            param1 = txtFileName.Text.Trim
-            Dim param2 As String
-            param2 = Nothing
+            Dim nomeFileAllegato As String
+            nomeFileAllegato = txtFileName.Text.Trim
+            Dim opzionale1 As String
+            opzionale1 = Nothing
 
-            ' With an intermediary, param2 carries the site, and the PIN typed by the user
-            ' replaces the encrypted one. Otherwise param2 stays Nothing.
+            ' With an intermediary, opzionale1 carries the site, and the PIN typed by the user
+            ' replaces the encrypted one. Otherwise opzionale1 stays Nothing.
             If pubIntermediario = True Then
-                param2 = pubSedeIntermediario.Trim
+                opzionale1 = pubSedeIntermediario.Trim
                 pinCode = pubPincode  'nel caso in cui sia in atto una delega il pincode è quello digitato
             End If
 
 
-            item = client.inviaFileMtom(param1, pinCode, proprietario, param2, Nothing, Nothing, buffer)
+            item = client.inviaFileMtom(nomeFileAllegato, pinCode, proprietario, opzionale1, Nothing, Nothing, buffer)
             client.Close()
             ' This resets the process-wide callback so that later HTTPS calls elsewhere in the
             ' application are not validated by this form's handler.
@@ -165,7 +155,7 @@ Public Class Form_InvioSS
                     End If
                     Riga = Riga & "LOGIN: " & pubLogin & vbCrLf
                     If pubIntermediario = True Then
-                        Riga = Riga & "INTERM. ENTRATEL: " & pubCodFiscIntermediario & "  (opzionale1: " & param2 & ")" & vbCrLf
+                        Riga = Riga & "INTERM. ENTRATEL: " & pubCodFiscIntermediario & "  (opzionale1: " & opzionale1 & ")" & vbCrLf
                     End If
                     Riga = Riga & "ALLEGATO: " & pubURLAllegatoZIP & vbCrLf
                     Riga = Riga & "C.F.MEDICO/PROP.: " & pubCFProprietario & vbCrLf
