@@ -80,13 +80,9 @@ Module ModPublic
         End If
 
         ' get Public Key from Certificate
-        Dim rsa As New RSACryptoServiceProvider(4096)
-        rsa = PaCertificate.PublicKey.Key
+        Dim rsa As RSACryptoServiceProvider = PaCertificate.PublicKey.Key
 
         Try
-
-            ' convert stringToCrypt in byte-array
-            Dim encoder As New UTF8Encoding
 
             ' encrypting String
             If stringToEncrypt.Trim <> "" Then
@@ -235,22 +231,22 @@ Module ModPublic
 
             Dim SP As String = ""
             Dim Install As String = ""
-            Dim RNames As String = ""
+            Dim Versione As String = ""
 
 
             ' Only subkeys whose names start with "v" are examined; the rest are skipped.
             For Each Cod In NDPRegKey.GetSubKeyNames()
                 If Cod.StartsWith("v") Then
                     Dim RegKey = NDPRegKey.OpenSubKey(Cod)
-                    RNames = DirectCast(RegKey.GetValue("Version", ""), String)
+                    Versione = DirectCast(RegKey.GetValue("Version", ""), String)
                     SP = RegKey.GetValue("SP", "").ToString()
                     Install = RegKey.GetValue("Install", "").ToString()
                     If Install = "" Then
                         'No install info; it must be in a child subkey.
-                        Console.WriteLine(Cod + "  " + RNames)
+                        Console.WriteLine(Cod + "  " + Versione)
                     Else
                         If Not (SP = "") AndAlso Install = "1" Then
-                            Console.WriteLine(Cod + "  " + RNames + "  SP" + SP)
+                            Console.WriteLine(Cod + "  " + Versione + "  SP" + SP)
                         End If
 
                     End If
@@ -258,32 +254,32 @@ Module ModPublic
                     ' The version comparison runs only on child subkeys of an entry that has no
                     ' Version value of its own. A Version stored directly on a "v..." key is
                     ' printed but never compared.
-                    If RNames = "" Then
+                    If Versione = "" Then
                         ' No version info in this sub-key, Go explore 
                         For Each Cod2 In RegKey.GetSubKeyNames()
                             Dim Cod2_RegKey = RegKey.OpenSubKey(Cod2)
-                            RNames = DirectCast(Cod2_RegKey.GetValue("Version", ""), String)
-                            If Not (RNames = "") Then
+                            Versione = DirectCast(Cod2_RegKey.GetValue("Version", ""), String)
+                            If Not (Versione = "") Then
                                 SP = Cod2_RegKey.GetValue("SP", "").ToString()
                             End If
 
                             Install = Cod2_RegKey.GetValue("Install", "").ToString()
 
-                            Console.WriteLine("NAME: " + RNames)
+                            Console.WriteLine("NAME: " + Versione)
 
                             ' Determina l'Installazione della versione più Aggiornata 
-                            If Val(Left(RNames, 3)) >= 4.5 Then
+                            If Val(Left(Versione, 3)) >= 4.5 Then
                                 CodeBuono = True
                             End If
 
                             If Install = "" Then
                                 ' No install info; 
-                                Console.WriteLine(Cod + "  " + RNames)
+                                Console.WriteLine(Cod + "  " + Versione)
                             Else
                                 If Not (SP = "") AndAlso Install = "1" Then
-                                    Console.WriteLine("  " + Cod2 + "  " + RNames + "  SP" + SP)
+                                    Console.WriteLine("  " + Cod2 + "  " + Versione + "  SP" + SP)
                                 ElseIf Install = "1" Then
-                                    Console.WriteLine("  " + Cod2 + "  " + RNames)
+                                    Console.WriteLine("  " + Cod2 + "  " + Versione)
                                 End If
 
                             End If
