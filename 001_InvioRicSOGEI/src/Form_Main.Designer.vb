@@ -46,7 +46,7 @@ Partial Class Form_Main
     Me.txtCodRegione = New System.Windows.Forms.TextBox()
     Me.txtCFProp = New System.Windows.Forms.TextBox()
     Me.Label3 = New System.Windows.Forms.Label()
-    Me.chkPasswordVisibile = New System.Windows.Forms.CheckBox()
+    Me.chkNascondiPassword = New System.Windows.Forms.CheckBox()
     Me.lblPINCriptato = New System.Windows.Forms.Label()
     Me.Label8 = New System.Windows.Forms.Label()
     Me.Label7 = New System.Windows.Forms.Label()
@@ -197,7 +197,7 @@ Partial Class Form_Main
     Me.gbLogin.Controls.Add(Me.txtCodRegione)
     Me.gbLogin.Controls.Add(Me.txtCFProp)
     Me.gbLogin.Controls.Add(Me.Label3)
-    Me.gbLogin.Controls.Add(Me.chkPasswordVisibile)
+    Me.gbLogin.Controls.Add(Me.chkNascondiPassword)
     Me.gbLogin.Controls.Add(Me.lblPINCriptato)
     Me.gbLogin.Controls.Add(Me.Label8)
     Me.gbLogin.Controls.Add(Me.Label7)
@@ -361,15 +361,15 @@ Partial Class Form_Main
     Me.Label3.Text = "COD.FISCALE MEDICO / PROPRIETARIO:"
     Me.Label3.TextAlign = System.Drawing.ContentAlignment.MiddleRight
     '
-    'chkPasswordVisibile
+    'chkNascondiPassword
     '
-    Me.chkPasswordVisibile.AutoSize = True
-    Me.chkPasswordVisibile.Location = New System.Drawing.Point(393, 42)
-    Me.chkPasswordVisibile.Name = "chkPasswordVisibile"
-    Me.chkPasswordVisibile.Size = New System.Drawing.Size(119, 17)
-    Me.chkPasswordVisibile.TabIndex = 24
-    Me.chkPasswordVisibile.Text = "Nascondi password"
-    Me.chkPasswordVisibile.UseVisualStyleBackColor = True
+    Me.chkNascondiPassword.AutoSize = True
+    Me.chkNascondiPassword.Location = New System.Drawing.Point(393, 42)
+    Me.chkNascondiPassword.Name = "chkNascondiPassword"
+    Me.chkNascondiPassword.Size = New System.Drawing.Size(119, 17)
+    Me.chkNascondiPassword.TabIndex = 24
+    Me.chkNascondiPassword.Text = "Nascondi password"
+    Me.chkNascondiPassword.UseVisualStyleBackColor = True
     '
     'lblPINCriptato
     '
@@ -607,7 +607,7 @@ Partial Class Form_Main
   Friend WithEvents Label2 As System.Windows.Forms.Label
   Friend WithEvents btnExit As CButtonLib.CButton
   Friend WithEvents gbLogin As System.Windows.Forms.GroupBox
-  Friend WithEvents chkPasswordVisibile As System.Windows.Forms.CheckBox
+  Friend WithEvents chkNascondiPassword As System.Windows.Forms.CheckBox
   Friend WithEvents lblPINCriptato As System.Windows.Forms.Label
   Friend WithEvents Label8 As System.Windows.Forms.Label
   Friend WithEvents Label7 As System.Windows.Forms.Label

@@ -19,10 +19,6 @@ Public Class Form_Main
 #Region "VARIABILI"
 
   'SE MENTRE STO CARICANDO LA FORM LAVORO SU CERTI CONTROL DA` ERRORE PERCHE' NON ANCORA INIZIALIZZATI -> USO QUESTA VARIABILE
-#End Region
-
-#Region "ENDPOINT"
-
   ''' <summary>
   ''' Stays True until Form_Main_Load ends; handlers check it to ignore events raised while controls
   ''' are being filled.
@@ -31,7 +27,7 @@ Public Class Form_Main
 
 #End Region
 
-#Region "EVENTI"
+#Region "DICHIARAZIONE VARIABILI"
 
   ''' <summary>
   ''' Command-line values, kept to restore them after test mode.
@@ -110,12 +106,12 @@ Public Class Form_Main
       Form_InvioSS.ShowDialog()
       ' pubRisposta is read before Close. "RICEVUTA" and "ESITO" chain into the matching button
       ' handlers.
-      Dim MMM = Form_InvioSS.pubRisposta
+      Dim Risposta = Form_InvioSS.pubRisposta
       Form_InvioSS.Close()
-      If MMM = "RICEVUTA" Then
+      If Risposta = "RICEVUTA" Then
         btnRicevute.PerformClick()
       End If
-      If MMM = "ESITO" Then
+      If Risposta = "ESITO" Then
         BtnEsito.PerformClick()
       End If
     End If
@@ -317,7 +313,7 @@ Public Class Form_Main
   ''' also tested for tags, and "####" inside an argument becomes a space.
   ''' </summary>
   Private Sub ParseCommandLineArgs()
-    Dim XS As String
+    Dim Valore As String
 
     Dim pos As Integer = 0
 
@@ -331,20 +327,20 @@ Public Class Form_Main
     For Each Argomento As String In My.Application.CommandLineArgs
 
       pos = pos + 1
-      XS = Replace(Argomento, "####", " ")
+      Valore = Replace(Argomento, "####", " ")
 
       Select Case pos
       Case 1
-        ModPublic.pubDiscoDiLavoro = XS
+        ModPublic.pubDiscoDiLavoro = Valore
       Case 2
-        ModPublic.pubCFProprietario = XS.ToUpper.Trim
+        ModPublic.pubCFProprietario = Valore.ToUpper.Trim
       Case 3
-        ModPublic.pubURLAllegatoZIP = XS
+        ModPublic.pubURLAllegatoZIP = Valore
       End Select
 
       ' Any value after the tag other than "M" selects structure mode.
-      If Mid(XS + Space(9), 1, 9) = "#MEDSTRU#" Then
-        If Replace(XS, "#MEDSTRU#", " ").Trim = "M" Then
+      If Mid(Valore + Space(9), 1, 9) = "#MEDSTRU#" Then
+        If Replace(Valore, "#MEDSTRU#", " ").Trim = "M" Then
           ModPublic.pubMedicoStruttura = "M"
           RBMedico.Checked = True
         Else
@@ -354,42 +350,42 @@ Public Class Form_Main
       End If
 
       ' A non-empty ASL, region or SSA code forces structure mode.
-      If Mid(XS, 1, 8) = "#CODASL#" Then
-        ModPublic.pubCodiceAsl = Replace(XS, "#CODASL#", " ").Trim
+      If Mid(Valore, 1, 8) = "#CODASL#" Then
+        ModPublic.pubCodiceAsl = Replace(Valore, "#CODASL#", " ").Trim
         If ModPublic.pubCodiceAsl <> "" Then
           RBFarmaciaStruttura.Checked = True
         End If
       End If
-      If Mid(XS, 1, 8) = "#CODREG#" Then
-        ModPublic.pubCodiceRegione = Replace(XS, "#CODREG#", " ").Trim
+      If Mid(Valore, 1, 8) = "#CODREG#" Then
+        ModPublic.pubCodiceRegione = Replace(Valore, "#CODREG#", " ").Trim
         If ModPublic.pubCodiceRegione <> "" Then
           RBFarmaciaStruttura.Checked = True
         End If
       End If
-      If Mid(XS, 1, 8) = "#CODSSA#" Then
-        ModPublic.pubCodiceSSA = Replace(XS, "#CODSSA#", " ").Trim
+      If Mid(Valore, 1, 8) = "#CODSSA#" Then
+        ModPublic.pubCodiceSSA = Replace(Valore, "#CODSSA#", " ").Trim
         If ModPublic.pubCodiceSSA <> "" Then
           RBFarmaciaStruttura.Checked = True
         End If
       End If
 
       ' 23/03/2018 AGGIUNTO PARAMETRO PATH CON CUI CAPIRE LA DIR DEL CODICE AZIENDA
-      If Mid(XS, 1, 6) = "#PATH#" Then
-        ModPublic.pubPathAzi = Replace(XS, "#PATH#", " ").Trim
+      If Mid(Valore, 1, 6) = "#PATH#" Then
+        ModPublic.pubPathAzi = Replace(Valore, "#PATH#", " ").Trim
       End If
 
       ' 30/01/2023
-      If Mid(XS, 1, 5) = "#LIC#" Then
-        ModPublic.pubLicenza = Replace(XS, "#LIC#", " ").Trim
+      If Mid(Valore, 1, 5) = "#LIC#" Then
+        ModPublic.pubLicenza = Replace(Valore, "#LIC#", " ").Trim
       End If
 
-      If Mid(XS, 1, 6) = "#ANNO#" Then
-        ModPublic.pubAZANNO = Replace(XS, "#ANNO#", " ").Trim
+      If Mid(Valore, 1, 6) = "#ANNO#" Then
+        ModPublic.pubAZANNO = Replace(Valore, "#ANNO#", " ").Trim
       End If
 
       ' Gestione credenziali per intermediario ENTRATEL 
-      If XS.Contains("#CODINTERM#") Then
-        ModPublic.pubCodFiscIntermediario = Replace(XS, "#CODINTERM#", " ").Trim.ToUpper 'IL COD.FISC. LO PASSO COME PARAMETRO #CODINTERM#
+      If Valore.Contains("#CODINTERM#") Then
+        ModPublic.pubCodFiscIntermediario = Replace(Valore, "#CODINTERM#", " ").Trim.ToUpper 'IL COD.FISC. LO PASSO COME PARAMETRO #CODINTERM#
         If ModPublic.pubCodFiscIntermediario.Length >= 11 Then
           ModPublic.pubSedeIntermediario = ModPublic.pubCodFiscIntermediario + "-000"
           Me.CBIntermediario.Checked = True
@@ -458,7 +454,7 @@ Public Class Form_Main
   End Sub
 #End Region
 
-#Region "DICHIARAZIONE VARIABILI"
+#Region "EVENTI"
 
   Private Sub cmbUnita_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbUnita.SelectedIndexChanged
     ' During load ParseCommandLineArgs sets the disk itself.
@@ -505,9 +501,9 @@ Public Class Form_Main
     End If
   End Sub
 
-  Private Sub chkPasswordVisibile_CheckedChanged(sender As Object, e As EventArgs) Handles chkPasswordVisibile.CheckedChanged
+  Private Sub chkNascondiPassword_CheckedChanged(sender As Object, e As EventArgs) Handles chkNascondiPassword.CheckedChanged
     If prvIsLoading = False Then
-      If chkPasswordVisibile.Checked Then
+      If chkNascondiPassword.Checked Then
         txtPassword.UseSystemPasswordChar = True
         txtCodicePIN.UseSystemPasswordChar = True
       Else
@@ -521,9 +517,9 @@ Public Class Form_Main
     SetEndPoint()
     If CheckInserimenti() = True Then
       Form_EsitoErrori.ShowDialog()
-      Dim MMM = Form_EsitoErrori.pubRisposta
+      Dim Risposta = Form_EsitoErrori.pubRisposta
       Form_EsitoErrori.Close()
-      If MMM = "RICEVUTA" Then
+      If Risposta = "RICEVUTA" Then
         btnRicevute.PerformClick()
       End If
     End If
