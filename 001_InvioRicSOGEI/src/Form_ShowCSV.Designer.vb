@@ -30,7 +30,7 @@ Partial Class Form_ShowCSV
         Me.BtnExit = New CButtonLib.CButton()
         Me.GroupBoxEsito = New System.Windows.Forms.GroupBox()
         Me.DGWResult = New System.Windows.Forms.DataGridView()
-        Me.BtnCopy = New CButtonLib.CButton()
+        Me.BtnApri = New CButtonLib.CButton()
         Me.GroupBoxEsito.SuspendLayout()
         CType(Me.DGWResult, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -99,28 +99,28 @@ Partial Class Form_ShowCSV
         Me.DGWResult.Size = New System.Drawing.Size(827, 414)
         Me.DGWResult.TabIndex = 37
         '
-        'BtnCopy
+        'BtnApri
         '
-        Me.BtnCopy.BackColor = System.Drawing.Color.Transparent
-        Me.BtnCopy.DesignerSelected = False
-        Me.BtnCopy.FocusBorderColor = System.Drawing.Color.FromArgb(CType(CType(70, Byte), Integer), CType(CType(110, Byte), Integer), CType(CType(160, Byte), Integer))
-        Me.BtnCopy.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.BtnCopy.ForeColor = System.Drawing.Color.Black
-        Me.BtnCopy.HoverBorderColor = System.Drawing.Color.FromArgb(CType(CType(120, Byte), Integer), CType(CType(140, Byte), Integer), CType(CType(160, Byte), Integer))
-        Me.BtnCopy.Image = CType(resources.GetObject("BtnCopy.Image"), System.Drawing.Image)
-        Me.BtnCopy.ImageAlign = System.Drawing.ContentAlignment.TopCenter
-        Me.BtnCopy.ImageIndex = 0
-        Me.BtnCopy.ImageSize = New System.Drawing.Size(32, 32)
-        Me.BtnCopy.Location = New System.Drawing.Point(16, 450)
-        Me.BtnCopy.Name = "BtnCopy"
-        Me.BtnCopy.PressedBorderColor = System.Drawing.Color.FromArgb(CType(CType(60, Byte), Integer), CType(CType(90, Byte), Integer), CType(CType(120, Byte), Integer))
-        Me.BtnCopy.ShadowColor = System.Drawing.Color.FromArgb(CType(CType(70, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
-        Me.BtnCopy.ShadowOffset = New System.Drawing.Point(2, 2)
-        Me.BtnCopy.Size = New System.Drawing.Size(131, 57)
-        Me.BtnCopy.TabIndex = 26
-        Me.BtnCopy.Text = "Apri il documento"
-        Me.BtnCopy.TextAlign = System.Drawing.ContentAlignment.BottomCenter
-        Me.BtnCopy.TextShadow = System.Drawing.Color.DarkGray
+        Me.BtnApri.BackColor = System.Drawing.Color.Transparent
+        Me.BtnApri.DesignerSelected = False
+        Me.BtnApri.FocusBorderColor = System.Drawing.Color.FromArgb(CType(CType(70, Byte), Integer), CType(CType(110, Byte), Integer), CType(CType(160, Byte), Integer))
+        Me.BtnApri.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BtnApri.ForeColor = System.Drawing.Color.Black
+        Me.BtnApri.HoverBorderColor = System.Drawing.Color.FromArgb(CType(CType(120, Byte), Integer), CType(CType(140, Byte), Integer), CType(CType(160, Byte), Integer))
+        Me.BtnApri.Image = CType(resources.GetObject("BtnApri.Image"), System.Drawing.Image)
+        Me.BtnApri.ImageAlign = System.Drawing.ContentAlignment.TopCenter
+        Me.BtnApri.ImageIndex = 0
+        Me.BtnApri.ImageSize = New System.Drawing.Size(32, 32)
+        Me.BtnApri.Location = New System.Drawing.Point(16, 450)
+        Me.BtnApri.Name = "BtnApri"
+        Me.BtnApri.PressedBorderColor = System.Drawing.Color.FromArgb(CType(CType(60, Byte), Integer), CType(CType(90, Byte), Integer), CType(CType(120, Byte), Integer))
+        Me.BtnApri.ShadowColor = System.Drawing.Color.FromArgb(CType(CType(70, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
+        Me.BtnApri.ShadowOffset = New System.Drawing.Point(2, 2)
+        Me.BtnApri.Size = New System.Drawing.Size(131, 57)
+        Me.BtnApri.TabIndex = 26
+        Me.BtnApri.Text = "Apri il documento"
+        Me.BtnApri.TextAlign = System.Drawing.ContentAlignment.BottomCenter
+        Me.BtnApri.TextShadow = System.Drawing.Color.DarkGray
         '
         'Form_ShowCSV
         '
@@ -128,7 +128,7 @@ Partial Class Form_ShowCSV
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.LightSteelBlue
         Me.ClientSize = New System.Drawing.Size(851, 518)
-        Me.Controls.Add(Me.BtnCopy)
+        Me.Controls.Add(Me.BtnApri)
         Me.Controls.Add(Me.BtnExit)
         Me.Controls.Add(Me.GroupBoxEsito)
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -143,5 +143,5 @@ Partial Class Form_ShowCSV
     Friend WithEvents BtnExit As CButtonLib.CButton
     Friend WithEvents GroupBoxEsito As System.Windows.Forms.GroupBox
     Friend WithEvents DGWResult As DataGridView
-    Friend WithEvents BtnCopy As CButtonLib.CButton
+    Friend WithEvents BtnApri As CButtonLib.CButton
 End Class

@@ -41,12 +41,7 @@ Public Class Form_ShowCSV
 
     End Sub
 
-    Private Sub BtnCopy_Click(sender As System.Object, e As System.EventArgs) Handles BtnCopy.Click
-        Dim copy_files(0) As String
-        copy_files(0) = pubNomeFileCSV
-
-        Dim do_files As New DataObject(DataFormats.FileDrop, copy_files)
-
+    Private Sub BtnApri_Click(sender As System.Object, e As System.EventArgs) Handles BtnApri.Click
         ' Opens the file with the program the desktop associates with its extension; on Unix
         ' through xdg-open, since Mono's shell-execute does not hand a document on to it.
         If Environment.OSVersion.Platform = PlatformID.Unix Then
