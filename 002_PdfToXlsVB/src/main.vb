@@ -20,7 +20,7 @@ Module Program
         ' Leggo gli argomenti della linea di comando
         Dim args() As String = Environment.GetCommandLineArgs()
         Dim sNomeFile As String
-        Dim fileXls As String
+        Dim pagine As String
         Dim DarePositivoaNegativo As Boolean = False
         Dim tipoEstratto As TipoEstrattoConto = TipoEstrattoConto.IntesaSanpaolo
 
@@ -64,19 +64,19 @@ Module Program
                 tipoEstratto = Program.TipoEstrattoConto.SmartCbi
             End If
 
-            fileXls = ""
+            pagine = ""
             Dim xlsPath = IO.Path.ChangeExtension(pdfPath, ".xls")
             Dim risultato As ConversionResult = Nothing
 
             Select Case tipoEstratto
                 Case Program.TipoEstrattoConto.BccRoma
-                    risultato = PdfToXlsConverter.ConvertiBCC(pdfPath, xlsPath, fileXls, DarePositivoaNegativo)
+                    risultato = PdfToXlsConverter.ConvertiBCC(pdfPath, xlsPath, pagine, DarePositivoaNegativo)
                 Case Program.TipoEstrattoConto.BancoPosta
-                    risultato = PdfToXlsConverter.ConvertiBancoPosta(pdfPath, xlsPath, fileXls, DarePositivoaNegativo)
+                    risultato = PdfToXlsConverter.ConvertiBancoPosta(pdfPath, xlsPath, pagine, DarePositivoaNegativo)
                 Case Program.TipoEstrattoConto.IntesaSanpaolo
-                    risultato = PdfToXlsConverter.ConvertiIntesa(pdfPath, xlsPath, fileXls, DarePositivoaNegativo)
+                    risultato = PdfToXlsConverter.ConvertiIntesa(pdfPath, xlsPath, pagine, DarePositivoaNegativo)
                 Case Program.TipoEstrattoConto.SmartCbi
-                    risultato = PdfToXlsConverter.ConvertiSmartCBI(pdfPath, xlsPath, fileXls, DarePositivoaNegativo)
+                    risultato = PdfToXlsConverter.ConvertiSmartCBI(pdfPath, xlsPath, pagine, DarePositivoaNegativo)
             End Select
             ' --- Apri il file XLS nell'applicazione grafica predefinita ---
             ' On Unix xdg-open gets it: Mono's shell-execute does not hand a document on to it.

@@ -22,16 +22,16 @@ Public Class DataGridViewColumnDecimalSorter
         Dim result As Integer = Nothing
         Dim riga As Integer = 0
         Try
-            Dim cell1 As DataGridViewRow = TryCast(x, DataGridViewRow)
-            Dim cell2 As DataGridViewRow = TryCast(y, DataGridViewRow)
+            Dim row1 As DataGridViewRow = TryCast(x, DataGridViewRow)
+            Dim row2 As DataGridViewRow = TryCast(y, DataGridViewRow)
 
             ' Objects that are not rows compare as equal.
-            If cell1 Is Nothing OrElse cell2 Is Nothing Then
+            If row1 Is Nothing OrElse row2 Is Nothing Then
                 Return 0
             End If
 
-            Dim value1 As String = If((cell1.Cells(columnIndex).Value IsNot Nothing), cell1.Cells(columnIndex).Value.ToString().Trim(), String.Empty)
-            Dim value2 As String = If((cell2.Cells(columnIndex).Value IsNot Nothing), cell2.Cells(columnIndex).Value.ToString().Trim(), String.Empty)
+            Dim value1 As String = If((row1.Cells(columnIndex).Value IsNot Nothing), row1.Cells(columnIndex).Value.ToString().Trim(), String.Empty)
+            Dim value2 As String = If((row2.Cells(columnIndex).Value IsNot Nothing), row2.Cells(columnIndex).Value.ToString().Trim(), String.Empty)
 
 
             ' Normalise to a dot decimal with no thousands marks, e.g. "1.234,5" with
