@@ -193,7 +193,7 @@ Public Class Form_EsitoErrori
         ' INVOCA IL WEB SERVICE
         ' ----------------------------------------------------------------------
         Try
-            Dim SICOGE_WS As New WebServiceDettaglioErrori.DettaglioErrori730Client("DettaglioErrori730Port", pubWebServiceDettErroriURL)
+            Dim DettaglioErroriWS As New WebServiceDettaglioErrori.DettaglioErrori730Client("DettaglioErrori730Port", pubWebServiceDettErroriURL)
             Dim InDati As New WebServiceDettaglioErrori.datiInput
             Dim OUTDati As WebServiceDettaglioErrori.datiOutput
 
@@ -230,11 +230,11 @@ Public Class Form_EsitoErrori
 
             System.Net.ServicePointManager.ServerCertificateValidationCallback = AddressOf CertificateHandlers
 
-            SICOGE_WS.ClientCredentials.UserName.UserName = pubLogin
-            SICOGE_WS.ClientCredentials.UserName.Password = pubPassword
-            SICOGE_WS.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior(pubLogin, pubPassword))
+            DettaglioErroriWS.ClientCredentials.UserName.UserName = pubLogin
+            DettaglioErroriWS.ClientCredentials.UserName.Password = pubPassword
+            DettaglioErroriWS.Endpoint.EndpointBehaviors.Add(New BasicAuthenticationBehavior(pubLogin, pubPassword))
 
-            OUTDati = SICOGE_WS.DettaglioErrori(InDati)
+            OUTDati = DettaglioErroriWS.DettaglioErrori(InDati)
 
             If Val(OUTDati.esitoChiamata) = 0 Then
                 'SCRITTURA FISICA DEI FILE IN LOCALE

@@ -117,7 +117,7 @@ Public NotInheritable Class PdfToXlsConverter
                         totaleRigheEsportate += 1
                         ' An .xls sheet holds at most 65536 rows. The conversion throws once the
                         ' next row index reaches 65535.
-                        If indiceRigaXls >= 65535 Then
+                        If indiceRigaXls >= NPOI.SS.SpreadsheetVersion.EXCEL97.LastRowIndex Then
                             Throw New InvalidOperationException("Il formato XLS ha raggiunto il limite massimo di righe.")
                         End If
                     End If

@@ -63,7 +63,7 @@ Public Class DataGridViewColumnDecimalSorter
                 Return 0
             End If
         Catch ex As Exception
-            MsgBox(ex.Message & Chr(13) & riga.ToString & Chr(13) & x.ToString & Chr(13) & y.ToString, MsgBoxStyle.Critical)
+            MsgBox(ex.Message & vbCr & riga.ToString & vbCr & x.ToString & vbCr & y.ToString, MsgBoxStyle.Critical)
         End Try
         Return result
     End Function
